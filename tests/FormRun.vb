@@ -1,0 +1,51 @@
+Imports System.Reflection
+Imports System.Security.Principal
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Shows frmMulti as the program does, behind its administrator check, and works it through its
+''' own controls; each message box it raises is answered and its text kept in Messages.
+''' </summary>
+Public Class FormRun
+    Implements IDisposable
+
+    Public ReadOnly Form As New frmMulti
+    Public ReadOnly Messages As New List(Of String)
+
+    Public Sub New(Optional principal As IPrincipal = Nothing)
+        Thread.CurrentPrincipal = If(principal, New WindowsPrincipal(WindowsIdentity.GetCurrent()))
+        Act(Sub() Form.Show())
+    End Sub
+
+    Public Function Control(name As String) As Control
+        Return Form.Controls(name)
+    End Function
+
+    ''' <summary>Runs action; a timer finds Mono's message box, keeps its text and closes it.</summary>
+    Public Sub Act(action As Action)
+        Dim answer As New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler answer.Tick,
+            Sub()
+                For Each box As Form In New ArrayList(Application.OpenForms)
+                    Dim text = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                    If text IsNot Nothing Then
+                        Messages.Add(text.GetValue(box))
+                        box.Close()
+                    End If
+                Next
+            End Sub
+        answer.Start()
+        action()
+        answer.Stop()
+    End Sub
+
+    Public Sub Click(name As String)
+        Act(Sub() CType(Control(name), Button).PerformClick())
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Form.Dispose()
+    End Sub
+End Class
