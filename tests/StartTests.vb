@@ -6,7 +6,7 @@ Public Class StartTests
         Using run As New FormRun()
             Assert.Equal("This is to create Multi-Firmware bootable media!", run.Messages(0).Trim())
             Assert.Equal("Removable Drive", run.Control("cboType").Text)
-            Assert.Contains("No Removable Drive", CType(run.Control("cboDestination"), ComboBox).Items.Cast(Of String)())
+            Assert.Equal({"No Removable Drive"}, CType(run.Control("cboDestination"), ComboBox).Items.Cast(Of String)())
             Assert.Equal("MULTIFIRM", run.Control("txtLabel").Text)
             Assert.True(run.Form.Visible)
         End Using
