@@ -37,8 +37,11 @@ Public Class FormRun
                 Next
             End Sub
         answer.Start()
-        action()
-        answer.Stop()
+        Try
+            action()
+        Finally
+            answer.Stop()
+        End Try
     End Sub
 
     Public Sub Click(name As String)
@@ -59,6 +62,13 @@ Public Class FormRun
                       " --image-property WINDOWS/VERSION/MAJOR=6 --image-property WINDOWS/VERSION/MINOR=" & minor &
                       " --image-property WINDOWS/VERSION/BUILD=7600").WaitForExit()
         Return folder
+    End Function
+
+    ''' <summary>What a tool prints when run with the given arguments.</summary>
+    Public Shared Function Output(tool As String, arguments As String) As String
+        Dim run As New Process With {.StartInfo = New ProcessStartInfo(tool, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True}}
+        run.Start()
+        Return run.StandardOutput.ReadToEnd()
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
