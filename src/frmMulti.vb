@@ -323,7 +323,7 @@ ResetForm:
                     ' The doubled %% is needed inside a batch file. When the fourth token of the
                     ' Version line is greater than 1, the jump skips copying bootmgr.efi and
                     ' bootx64.efi.
-                    FInfo.WriteLine("For /F " & """tokens=4 delims=. """ & " %%i IN (" & "'dism /Get-ImageInfo /ImageFile:" & txtSource.Text & "\sources\boot.wim /Index:1 ^" & "|More +3 ^" & "|Find " & """Version""') Do (")
+                    FInfo.WriteLine("For /F " & """tokens=4 delims=. """ & " %%i IN (" & "'dism /Get-ImageInfo /ImageFile:""" & txtSource.Text & "\sources\boot.wim"" /Index:1 ^" & "|More +3 ^" & "|Find " & """Version""') Do (")
                     FInfo.WriteLine("If %%i GTR 1 Goto :writesect")
                     FInfo.WriteLine(")")
                     FInfo.WriteLine("xcopy bootmgr.efi " & SelDrive & ":\ /E /H /Y")
