@@ -375,8 +375,9 @@ ResetForm:
                     .StartInfo.FileName = "oscdimg.exe"
                     ' Two boot entries go into the image: p0 is the BIOS platform with
                     ' etfsboot.com, pEF the UEFI platform with efisys.bin. The ISO path does not
-                    ' use the architecture check.
-                    .StartInfo.Arguments = "-m -h -u2 -udfver102 -bootdata:2#p0,e,b" & txtSource.Text & "boot\etfsboot.com#pEF,e,b" & txtSource.Text & "efi\microsoft\boot\efisys.bin -l" & txtLabel.Text & " " & txtSource.Text & " " & txtDestination.Text
+                    ' use the architecture check. Paths and label are quoted for spaces; the source
+                    ' folder ends in a doubled backslash so that it does not escape the closing quote.
+                    .StartInfo.Arguments = "-m -h -u2 -udfver102 -bootdata:2#p0,e,b""" & txtSource.Text & "\boot\etfsboot.com""#pEF,e,b""" & txtSource.Text & "\efi\microsoft\boot\efisys.bin"" -l""" & txtLabel.Text & """ """ & txtSource.Text.TrimEnd("\"c) & "\\"" """ & txtDestination.Text & """"
                     .StartInfo.WindowStyle = ProcessWindowStyle.Normal
                     .Start()
                     .WaitForExit()

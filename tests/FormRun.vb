@@ -49,16 +49,16 @@ Public Class FormRun
     End Sub
 
     ''' <summary>
-    ''' A new source folder holding sources/boot.wim, captured by wimlib from a small folder, with the
-    ''' architecture arch (9 is x64, 0 x86) and the version 6.minor.7600.
+    ''' A new source folder, its name holding a space, with sources/boot.wim, captured by wimlib from
+    ''' a small folder, with the architecture arch (9 is x64, 0 x86) and the version 6.minor.7600.
     ''' </summary>
     Public Shared Function Source(arch As Integer, Optional minor As Integer = 1) As String
-        Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & " winpe")).FullName
         Directory.CreateDirectory(folder & "/setup")
         Directory.CreateDirectory(folder & "/sources")
         File.WriteAllText(folder & "/setup/readme.txt", "Windows PE")
-        Process.Start("wimlib-imagex", "capture " & folder & "/setup " & folder & "/sources/boot.wim").WaitForExit()
-        Process.Start("wimlib-imagex", "info " & folder & "/sources/boot.wim 1 --image-property WINDOWS/ARCH=" & arch &
+        Process.Start("wimlib-imagex", "capture """ & folder & "/setup"" """ & folder & "/sources/boot.wim""").WaitForExit()
+        Process.Start("wimlib-imagex", "info """ & folder & "/sources/boot.wim"" 1 --image-property WINDOWS/ARCH=" & arch &
                       " --image-property WINDOWS/VERSION/MAJOR=6 --image-property WINDOWS/VERSION/MINOR=" & minor &
                       " --image-property WINDOWS/VERSION/BUILD=7600").WaitForExit()
         Return folder

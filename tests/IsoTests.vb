@@ -10,12 +10,12 @@ Public Class IsoTests
             CType(run.Control("cboType"), ComboBox).SelectedIndex = 1
             run.Control("txtDestination").Text = source & ".iso"
             run.Control("txtSource").Text = source
-            run.Control("txtLabel").Text = "WINPE_ISO"
+            run.Control("txtLabel").Text = "WINPE ISO"
             run.Click("btnStart")
             Assert.Equal("Done!", run.Control("txtResults").Text)
             Assert.Equal("The operation was completed!", run.Messages.Last())
-            Dim report = FormRun.Output("xorriso", "-indev " & source & ".iso -pvd_info -report_el_torito plain")
-            Assert.Contains("Volume Id    : WINPE_ISO", report)
+            Dim report = FormRun.Output("xorriso", "-indev """ & source & ".iso"" -pvd_info -report_el_torito plain")
+            Assert.Contains("Volume Id    : WINPE ISO", report)
             Assert.Matches("boot img :   1  BIOS .*\n.*boot img :   2  UEFI ", report)
             Assert.Contains("img path :   1  /boot/etfsboot.com", report)
             Assert.Contains("img path :   2  /efi/microsoft/boot/efisys.bin", report)
