@@ -184,7 +184,7 @@ FinishDrive:
     End Function
 #End Region
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMulti_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo ErrLoad
         isAdministrator()
         cboType.SelectedIndex = 0
