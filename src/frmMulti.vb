@@ -104,7 +104,6 @@ FinishDrive:
             .Start()
             .WaitForExit()
         End With
-        Dim Infoerr As Integer
         ' An empty source shows Idle whatever the script's exit code was.
         If txtSource.Text = "" Then
             txtResults.Text = "Idle..."
@@ -113,19 +112,17 @@ FinishDrive:
                 ' Find exits with 0 when "x64" appears in Dism's output and 1 when it does not, so
                 ' 0 picks the 64-bit FAT32 layout and 1 the 32-bit NTFS layout; any other code
                 ' leaves the status at Idle.
-                Infoerr = CheckWimArch.ExitCode
-                If Infoerr.ToString = 0 Then
+                If CheckWimArch.ExitCode = 0 Then
                     txtResults.Text = "Create Dual-Firmware Bootable 64-bit on FAT32 USB."
-                ElseIf (Infoerr.ToString) = 1 Then
+                ElseIf CheckWimArch.ExitCode = 1 Then
                     txtResults.Text = "Create BIOS-Firmware Bootable 32-bit on NTFS USB."
                 Else
                     txtResults.Text = "Idle..."
                 End If
             ElseIf cboType.SelectedIndex = 1 Then
-                Infoerr = CheckWimArch.ExitCode
-                If Infoerr.ToString = 0 Then
+                If CheckWimArch.ExitCode = 0 Then
                     txtResults.Text = "Create Dual-Firmware Bootable 64-bit ISO Image."
-                ElseIf (Infoerr.ToString) = 1 Then
+                ElseIf CheckWimArch.ExitCode = 1 Then
                     txtResults.Text = "Create BIOS-Firmware Bootable 32-bit ISO Image."
                 Else
                     txtResults.Text = "Idle..."
@@ -287,7 +284,6 @@ ResetForm:
             .Start()
             .WaitForExit()
         End With
-        Dim Infoerr As Integer
         If cboType.SelectedIndex = 0 Then
             Dim SelDriveName As String = cboDestination.Text
             ' Only the first character is kept, so "E:\     USBDATA" gives E; list items must
@@ -303,8 +299,7 @@ ResetForm:
                 MsgBox("Please check USB label!", MsgBoxStyle.Exclamation, "Multi-Firmware Media")
                 txtLabel.Focus()
             Else
-                Infoerr = CheckWimArch.ExitCode
-                If Infoerr.ToString = 0 Then
+                If CheckWimArch.ExitCode = 0 Then
                     FormDisable()
                     If Dir("Prepare.cmd") <> "" Then My.Computer.FileSystem.DeleteFile("Prepare.cmd")
                     Dim FInfo As StreamWriter = My.Computer.FileSystem.OpenTextFileWriter("Prepare.cmd", True)
@@ -338,7 +333,7 @@ ResetForm:
                     txtResults.Text = "Working..."
                     CreateUSB()
                     WorkComplete()
-                ElseIf (Infoerr.ToString) = 1 Then
+                ElseIf CheckWimArch.ExitCode = 1 Then
                     FormDisable()
                     If Dir("Prepare.cmd") <> "" Then My.Computer.FileSystem.DeleteFile("Prepare.cmd")
                     Dim FInfo As StreamWriter = My.Computer.FileSystem.OpenTextFileWriter("Prepare.cmd", True)
